@@ -91,7 +91,7 @@ Module basZip
     Declare Function ZipQueryFunctionList Lib "zip32j" (ByVal iFunction As IntPtr) As IntPtr
 
     '-------for unZip32.dll----------------------------------------------
-    Declare Function UnZip Lib "unzip32" (ByVal hwnd As IntPtr, ByRef szCmdLine As String, ByRef szOutput As String, ByVal dwSize As IntPtr) As IntPtr
+    Declare Function UnZip Lib "unzip32" (ByVal hwnd As IntPtr, ByVal szCmdLine As String, ByVal szOutput As String, ByVal dwSize As IntPtr) As IntPtr
 
 
     ''' <summary>  
