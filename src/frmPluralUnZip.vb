@@ -66,6 +66,8 @@ Public Class frmPluralUnZip
 		pGetSaveFormSetting(eGetSave.eGet, Me, False, False, True, False, False, False, False, False)
 
 		GetSaveFolderList(eGetSave.eGet)
+		GetSaveSetting(eGetSave.eGet)
+		GetSaveArcFileList(eGetSave.eGet)
 
 		' CmdStop is stacked on CmdStart. The run code swaps their visibility so the two share one
 		' spot.
@@ -191,7 +193,7 @@ Public Class frmPluralUnZip
 
 		Dim strPath As String = Me.TxtPathPut.Text
 
-		If strPath <> "" Then Process.Start(strPath)
+		If strPath <> "" Then pOpenExplorer(strPath)
 
 	End Sub
 
@@ -415,7 +417,7 @@ exit_sub:
 		Dim strMsg As String = "ファイルは追加できません."
 		Dim intFileChk As Integer = 0
 		Dim strFiles() As String = CType(e.Data.GetData(DataFormats.FileDrop), String())
-		Dim atr As IO.FileAttributes = IO.File.GetAttributes("C:\")
+		Dim atr As IO.FileAttributes = IO.FileAttributes.Normal
 
 		' The flag must be set before pAddComboBoxItem, which can change the selection and raise
 		' SelectedIndexChanged.
@@ -463,7 +465,7 @@ exit_sub:
 		Dim intFileChk As Integer = 0
 
 		Dim strFiles() As String = CType(e.Data.GetData(DataFormats.FileDrop), String())
-		Dim atr As IO.FileAttributes = IO.File.GetAttributes("C:\")
+		Dim atr As IO.FileAttributes = IO.FileAttributes.Normal
 
 		Me.mbolCmbFolderDrag = True
 		System.Windows.Forms.Application.DoEvents()
@@ -544,6 +546,9 @@ exit_sub:
 		End Try
 		If strMsg.Length = 0 Then
 		Else
+			If Not bolExclamation Then MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.OK,
+						MessageBoxIcon.Exclamation)
+			etRet = eRetCode.failed
 		End If
 
 		Return etRet
@@ -619,11 +624,12 @@ exit_sub:
 
 		'設定ファイルのパス生成
 		pCreatePath(strPathSetting)
-		' The search folder path becomes part of the file name, and ":" and "\" are not allowed in
-		' a file name, so full-width forms replace them. For example, "C:\data" becomes
+		' The search folder path becomes part of the file name, and ":", "\" and "/" are not
+		' allowed in a file name, so full-width forms replace them. For example, "C:\data" becomes
 		' "setting_C：￥data.txt".
 		strFileName = strFileName.Replace(mKEY_KUGI, "：")
 		strFileName = strFileName.Replace("\", "￥")
+		strFileName = strFileName.Replace("/", "／")
 
 		strFl = pAdd_PathFile(strPathSetting, mMSG_FILE_HEADER_SETTING & strFileName & ".txt")
 
@@ -1183,7 +1189,8 @@ exit_sub:
 				pDoevents()
 				' After a full pass that was not stopped, the output folder is searched for zip/gz
 				' files using the name-header filter. If the search succeeds, LstFile is backed up
-				' to lstFileBk and a second pass runs with bolRecursion True, which writes under
+				' to lstFileBk and filled with the files found, and a second pass runs over them with
+				' bolRecursion True, which writes under
 				' "_Recursion". Only one extra level runs, because the nested call takes the
 				' restore branch and never searches again.
 				pRetVal = pGetPath2FileListNetA(strPathSerach, lstFolder, strFileNameHead,
@@ -1197,6 +1204,8 @@ exit_sub:
 					For j As Integer = 0 To Me.LstFile.Items.Count - 1
 						Me.lstFileBk.Items.Add(Me.LstFile.Items(j))
 					Next
+					Me.LstFile.Items.Clear()
+					Me.LstFile.Items.AddRange(lstFolder.ToArray)
 
 					' The nested call runs its own UI setup, resets mStop, writes its own log and
 					' re-enables the buttons before returning here.
@@ -1231,7 +1240,7 @@ exit_sub:
 					strMsgDisplay = "エラーがありました." & vbCrLf & "ログを確認してください."
 					MsgBox(Trim(strMsgDisplay), MsgBoxStyle.Critical, "中止")
 					strFileFullCurr = Me.TxtPathPut.Text
-					If strFileFullCurr <> "" Then Process.Start(strFileFullCurr)
+					If strFileFullCurr <> "" Then pOpenExplorer(strFileFullCurr)
 				End If
 			End If
 		End If
