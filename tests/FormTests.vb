@@ -4,10 +4,14 @@ Public Class FormTests
 	Inherits FormTest
 
 	<Fact>
-	Public Sub Start_ShowsVersionAndRestoresPositionAndFolderHistory()
+	Public Sub Start_ShowsVersion_RestoresPositionHistorySettingsAndList()
 		Dim f As frmPluralUnZip = Open()
 		f.Location = New Drawing.Point(33, 44)
 		f.cmbFolder.Items.AddRange({Dir("a"), Dir("b")})
+		f.LstFile.Items.Add("/x/a.zip")
+		f.TxtPathPut.Text = Dir("out")
+		f.TxtPassword.Text = "pw"
+		f.ChkUnZip.Checked = True
 		f.Close()
 
 		f = Open()
@@ -15,6 +19,10 @@ Public Class FormTests
 		Assert.Equal("Zip/Tarファイル一括解凍  ver : " & pGetAppVersion(False), f.Text)
 		Assert.Equal(New Drawing.Point(33, 44), f.Location)
 		Assert.Equal({Dir("a"), Dir("b")}, f.cmbFolder.Items.Cast(Of String))
+		Assert.Equal({"/x/a.zip"}, f.LstFile.Items.Cast(Of String))
+		Assert.Equal(Dir("out"), f.TxtPathPut.Text)
+		Assert.Equal("pw", f.TxtPassword.Text)
+		Assert.True(f.ChkUnZip.Checked)
 	End Sub
 
 	<Fact>

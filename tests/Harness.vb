@@ -1,5 +1,9 @@
 Imports System.IO
 Imports System.Reflection
+Imports System.Runtime.InteropServices
+
+' The tests share the process's settings folder variable and standard output.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' Each test gets a fresh temp folder, with the settings folder under it, and opens the form as
@@ -19,6 +23,7 @@ Public MustInherit Class FormTest
 	Protected Sub New()
 		Directory.CreateDirectory(Root)
 		Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Dir("config"))
+		Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Dir("desktop"))
 		mTimer.Start()
 	End Sub
 
@@ -61,6 +66,59 @@ Public MustInherit Class FormTest
 		Fire(f, strControl & "_DragEnter", e)
 		If e.Effect <> DragDropEffects.None Then Fire(f, strControl & "_DragDrop", e)
 		Return e.Effect
+	End Function
+
+	''' <summary>Packs the files (each "folder/name", holding its own name) with the command, whose
+	''' arguments take the archive's path as {0}; gives the archive's path.</summary>
+	Protected Function Pack(strArchive As String, strCmd As String, strArgs As String, ParamArray files() As String) As String
+		Dim strStage As String = Dir("stage_" & Path.GetFileName(strArchive))
+		For Each strFile As String In files
+			Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(strStage, strFile)))
+			File.WriteAllText(Path.Combine(strStage, strFile), strFile)
+		Next
+		Directory.CreateDirectory(Path.GetDirectoryName(strArchive))
+		Dim info As New ProcessStartInfo(strCmd, String.Format(strArgs, strArchive)) With {.WorkingDirectory = strStage, .UseShellExecute = False}
+		Using p As Process = Process.Start(info)
+			p.WaitForExit()
+		End Using
+		Return strArchive
+	End Function
+
+	Protected Function Zip(strArchive As String, ParamArray files() As String) As String
+		Return Pack(strArchive, "zip", "-q -r ""{0}"" .", files)
+	End Function
+
+	''' <summary>Runs the action and gives what the programs that it starts write on the standard
+	''' output once it holds strExpected, or after five seconds.</summary>
+	Protected Function ChildOutput(strExpected As String, action As Action) As String
+		Dim strFile As String = Path.Combine(Root, "stdout.txt")
+		Dim fd As Integer = OpenFd(strFile, O_WRONLY_CREAT_TRUNC, &O644)
+		Dim fdSaved As Integer = dup(1)
+		dup2(fd, 1)
+		close(fd)
+		Try
+			action()
+		Finally
+			dup2(fdSaved, 1)
+			close(fdSaved)
+		End Try
+		Dim strOut As String = ""
+		For i As Integer = 1 To 100
+			strOut = File.ReadAllText(strFile)
+			If strOut.Contains(strExpected) Then Exit For
+			Threading.Thread.Sleep(50)
+		Next
+		Return strOut
+	End Function
+
+	Private Const O_WRONLY_CREAT_TRUNC As Integer = &H1 Or &H40 Or &H200
+	<DllImport("libc", EntryPoint:="open")> Private Shared Function OpenFd(strPath As String, intFlags As Integer, intMode As Integer) As Integer
+	End Function
+	<DllImport("libc")> Private Shared Function dup(fd As Integer) As Integer
+	End Function
+	<DllImport("libc")> Private Shared Function dup2(fd As Integer, fd2 As Integer) As Integer
+	End Function
+	<DllImport("libc")> Private Shared Function close(fd As Integer) As Integer
 	End Function
 
 	Private Sub Tick(sender As Object, e As EventArgs) Handles mTimer.Tick
