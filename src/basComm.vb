@@ -44,7 +44,6 @@ Module basComm
 				IO.File.WriteAllText(strFl, frm.Left & "," & frm.Top)
 			ElseIf IO.File.Exists(strFl) Then
 				Dim strPos() As String = IO.File.ReadAllText(strFl).Split(","c)
-				frm.StartPosition = FormStartPosition.Manual
 				frm.Location = New Point(CInt(strPos(0)), CInt(strPos(1)))
 			End If
 		Catch ex As Exception
