@@ -36,11 +36,12 @@ Module basComm
 	''' Writes or reads the form's position in "form name.pos" in the settings folder.
 	''' </summary>
 	Public Sub pGetSaveFormSetting(ByVal bolGet As eGetSave, ByVal frm As Form, ParamArray bolOptions() As Boolean)
-		Dim strFl As String = pAdd_PathFile(pGetPath2GalratecAppExeRoute(), frm.Name & ".pos")
+		Dim strPathSetting As String = pGetPath2GalratecAppExeRoute()
+		Dim strFl As String = pAdd_PathFile(strPathSetting, frm.Name & ".pos")
 
 		Try
 			If bolGet = eGetSave.eSave Then
-				pCreatePath(pGetPath2GalratecAppExeRoute())
+				pCreatePath(strPathSetting)
 				IO.File.WriteAllText(strFl, frm.Left & "," & frm.Top)
 			ElseIf IO.File.Exists(strFl) Then
 				Dim strPos() As String = IO.File.ReadAllText(strFl).Split(","c)
@@ -212,9 +213,8 @@ Module basComm
 	''' The extension without its dot; "" when the name has none.
 	''' </summary>
 	Public Function pGetFileName2ExtendNameNet(ByVal strName As String) As String
-		Dim intP As Integer = strName.LastIndexOf(".")
-		If intP <= strName.LastIndexOfAny(mSEPARATORS) Then Return ""
-		Return strName.Substring(intP + 1)
+		Dim intP As Integer = mExtendDot(strName)
+		Return If(intP < 0, "", strName.Substring(intP + 1))
 	End Function
 
 	Public Function pGetFileName2NoExtend(ByVal strName As String) As String
@@ -222,9 +222,16 @@ Module basComm
 	End Function
 
 	Public Function pGetFileName2NoExtendNet(ByVal strName As String) As String
+		Dim intP As Integer = mExtendDot(strName)
+		Return If(intP < 0, strName, strName.Substring(0, intP))
+	End Function
+
+	''' <summary>
+	''' Where the extension's dot stands: the last dot after the last separator, else -1.
+	''' </summary>
+	Private Function mExtendDot(ByVal strName As String) As Integer
 		Dim intP As Integer = strName.LastIndexOf(".")
-		If intP <= strName.LastIndexOfAny(mSEPARATORS) Then Return strName
-		Return strName.Substring(0, intP)
+		Return If(intP > strName.LastIndexOfAny(mSEPARATORS), intP, -1)
 	End Function
 
 	''' <summary>
