@@ -18,11 +18,11 @@ char *path_from(const char *text, size_t len)
 	return path;
 }
 
-/* Writes the message into output, at most size bytes with the ending NUL. */
-static void tell(char *output, size_t size, const char *msg)
+/* Writes "<archive>: <message>" into output, at most size bytes with the ending NUL. */
+static void tell(char *output, size_t size, const char *archive, const char *msg)
 {
 	if (output != NULL && size > 0)
-		snprintf(output, size, "%s", msg);
+		snprintf(output, size, "%s: %s", archive, msg);
 }
 
 int extract_archive(const char *archive, const char *dest, const char *password, int raw,
@@ -34,21 +34,24 @@ int extract_archive(const char *archive, const char *dest, const char *password,
 	int r, ret = 0;
 
 	archive_read_support_filter_all(a);
-	archive_read_support_format_all(a);
-	if (raw)
+	/* tar32 takes a .tar.gz or a plain .gz: any other format would bid for the plain file's content. */
+	if (raw) {
+		archive_read_support_format_tar(a);
 		archive_read_support_format_raw(a);
+	} else
+		archive_read_support_format_all(a);
 	if (password != NULL)
 		archive_read_add_passphrase(a, password);
 	archive_write_disk_set_options(disk, ARCHIVE_EXTRACT_TIME | ARCHIVE_EXTRACT_SECURE_NODOTDOT |
 				       ARCHIVE_EXTRACT_SECURE_SYMLINKS);
 
 	if (archive_read_open_filename(a, archive, 10240) != ARCHIVE_OK) {
-		tell(output, size, archive_error_string(a));
+		tell(output, size, archive, archive_error_string(a));
 		ret = 1;
 	}
 	while (ret == 0 && (r = archive_read_next_header(a, &entry)) != ARCHIVE_EOF) {
 		if (r != ARCHIVE_OK) {
-			tell(output, size, archive_error_string(a));
+			tell(output, size, archive, archive_error_string(a));
 			ret = 2;
 			break;
 		}
@@ -70,7 +73,7 @@ int extract_archive(const char *archive, const char *dest, const char *password,
 		free(plain);
 
 		if (archive_write_header(disk, entry) != ARCHIVE_OK) {
-			tell(output, size, archive_error_string(disk));
+			tell(output, size, archive, archive_error_string(disk));
 			ret = 3;
 			break;
 		}
@@ -81,7 +84,7 @@ int extract_archive(const char *archive, const char *dest, const char *password,
 			if (archive_write_data_block(disk, buf, len, offset) != ARCHIVE_OK)
 				break;
 		if (r != ARCHIVE_EOF) {
-			tell(output, size, archive_error_string(a));
+			tell(output, size, archive, archive_error_string(a));
 			ret = 4;
 			break;
 		}
@@ -89,7 +92,7 @@ int extract_archive(const char *archive, const char *dest, const char *password,
 	}
 	archive_read_free(a);
 	archive_write_free(disk);
-	if (ret == 0)
-		tell(output, size, "");
+	if (ret == 0 && output != NULL && size > 0)
+		output[0] = '\0';
 	return ret;
 }

@@ -42,7 +42,7 @@ Public Class ExtractTests
 		Fire(f, "CmdStart_Click")
 
 		Assert.False(File.Exists(Path.Combine(Dir("out"), "s.txt")))
-		Assert.NotEqual("", Log().Split({vbCrLf}, StringSplitOptions.None).Last.Trim)
+		Assert.StartsWith(strZip & ": ", Log().Split({vbCrLf, vbLf}, StringSplitOptions.None).Last)
 		Assert.Equal({strZip}, f.LstZip.Items.Cast(Of String))
 	End Sub
 

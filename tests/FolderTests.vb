@@ -75,7 +75,7 @@ Public Class FolderTests
 	Public Sub FolderMode_ExtractsTarGzWithFoldersAndPlainGz()
 		Pack(Path.Combine(Dir("in"), "t.tar.gz"), "tar", "czf ""{0}"" .", "d/e.txt", "f.txt")
 		Using gz As New GZipStream(File.Create(Path.Combine(Dir("in"), "p.txt.gz")), CompressionMode.Compress)
-			gz.Write({65, 66}, 0, 2)
+			gz.Write(Text.Encoding.ASCII.GetBytes("plain" & vbLf), 0, 6)
 		End Using
 		Dim f As frmPluralUnZip = FolderMode()
 		Answer(DialogResult.Yes)
@@ -83,7 +83,7 @@ Public Class FolderTests
 
 		Fire(f, "CmdStart_Click")
 
-		Assert.Equal("AB", File.ReadAllText(Path.Combine(Dir("out"), "p.txt")))
+		Assert.Equal("plain" & vbLf, File.ReadAllText(Path.Combine(Dir("out"), "p.txt")))
 		Assert.Equal("d/e.txt", File.ReadAllText(Path.Combine(Dir("out"), "0001_t.tar.gz", "d", "e.txt")))
 		Assert.True(File.Exists(Path.Combine(Dir("out"), "0001_t.tar.gz", "f.txt")))
 	End Sub
