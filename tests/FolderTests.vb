@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.IO.Compression
-
 Public Class FolderTests
 	Inherits FormTest
 

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports System.Runtime.InteropServices
-
 ' The tests share the process's settings folder variable and standard output.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
