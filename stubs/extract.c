@@ -18,6 +18,21 @@ char *path_from(const char *text, size_t len)
 	return path;
 }
 
+/* The next argument of the command line, quoted or plain, as path_from gives it; NULL at its end.
+ * An unquoted argument ends at a space, as the DLLs' own command lines are read. */
+char *next_arg(const char **line)
+{
+	const char *p = *line + strspn(*line, " ");
+	size_t len = *p == '"' ? strcspn(p + 1, "\"") + 1 : strcspn(p, " ");
+
+	if (*p == '\0')
+		return NULL;
+	if (*p == '"' && p[len] == '"')
+		len++;
+	*line = p + len;
+	return path_from(p, len);
+}
+
 /* Writes "<archive>: <message>" into output, at most size bytes with the ending NUL. */
 static void tell(char *output, size_t size, const char *archive, const char *msg)
 {

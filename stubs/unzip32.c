@@ -1,7 +1,7 @@
 /* Stand-in for the Windows DLL unzip32 (its UnZip function), over Debian's libarchive; not the
  * maker's DLL. Takes the command line that the form builds:
- *   -o --i  -P<password> "<archive>" <dest>\
- * options first, then the archive (quoted or plain), then the destination, which is the rest. */
+ *   -o --i  -P<password> "<archive>" "<dest>\"
+ * options first, then the archive and the destination, each quoted or plain. */
 #include <stdint.h>
 #include <stdlib.h>
 #include <string.h>
@@ -22,11 +22,10 @@ intptr_t UnZip(void *hwnd, const char *cmdline, char *output, intptr_t size)
 		}
 		p += len;
 	}
-	size_t len = *p == '"' ? strcspn(p + 1, "\"") + 2 : strcspn(p, " ");
-	char *archive = path_from(p, len);
-	char *dest = path_from(p + len, strlen(p + len));
+	char *archive = next_arg(&p);
+	char *dest = next_arg(&p);
 
-	int ret = extract_archive(archive, dest, password, 0, output, (size_t)size);
+	int ret = archive && dest ? extract_archive(archive, dest, password, 0, output, (size_t)size) : 1;
 	free(password);
 	free(archive);
 	free(dest);
