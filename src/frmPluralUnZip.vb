@@ -1317,9 +1317,9 @@ exit_sub:
 			' Zip形式の場合
 			If strExtend = "ZIP" Then
 
-				' The archive path is wrapped in quotes. The temp path is passed as built by the
-				' caller and ends with "\". The password, when given, follows -P with no space
-				' between them.
+				' Both paths are wrapped in quotes. The temp path is passed as built by the caller
+				' and ends with "\". The password, when given, follows -P with no space between
+				' them.
 				strArcFile = "-o --i "
 				' パスワード設定の場合パス渡す
 				If Me.TxtPassword.Text.Length = 0 Then
@@ -1328,13 +1328,13 @@ exit_sub:
 				End If
 				' 解凍元/先
 				'パスに"をつける
-				strArcFile = strArcFile & " """ & strFileFullCurr & """ " & strPathTemp
+				strArcFile = strArcFile & " """ & strFileFullCurr & """ """ & strPathTemp & """"
 
 				'解凍
 				pRetVal = pUnZip32(Nothing, strArcFile, strErrMsg)
 			Else
 				' TAR形式の場合
-				strArcFile = " --display-dialog=0 -xvf " & strFileFullCurr & " -o " & strPathTemp
+				strArcFile = " --display-dialog=0 -xvf """ & strFileFullCurr & """ -o """ & strPathTemp & """"
 				' The Tar function returns 0 on success. Any other value is reported with a fixed
 				' message, because no DLL text is used here.
 				Dim intResult As Integer = Tar(Me.Handle, strArcFile, strErrMsg, Nothing)

@@ -69,9 +69,9 @@ Public Class FolderTests
 	End Sub
 
 	<Fact>
-	Public Sub FolderMode_ExtractsTarGzWithFoldersAndPlainGz()
+	Public Sub FolderMode_ExtractsTarGzWithFoldersAndPlainGzWithASpace()
 		Pack(Path.Combine(Dir("in"), "t.tar.gz"), "tar", "czf ""{0}"" .", "d/e.txt", "f.txt")
-		Using gz As New GZipStream(File.Create(Path.Combine(Dir("in"), "p.txt.gz")), CompressionMode.Compress)
+		Using gz As New GZipStream(File.Create(Path.Combine(Dir("in"), "p q.txt.gz")), CompressionMode.Compress)
 			gz.Write(Text.Encoding.ASCII.GetBytes("plain" & vbLf), 0, 6)
 		End Using
 		Dim f As frmPluralUnZip = FolderMode()
@@ -80,7 +80,7 @@ Public Class FolderTests
 
 		Fire(f, "CmdStart_Click")
 
-		Assert.Equal("plain" & vbLf, File.ReadAllText(Path.Combine(Dir("out"), "p.txt")))
+		Assert.Equal("plain" & vbLf, File.ReadAllText(Path.Combine(Dir("out"), "p q.txt")))
 		Assert.Equal("d/e.txt", File.ReadAllText(Path.Combine(Dir("out"), "0001_t.tar.gz", "d", "e.txt")))
 		Assert.True(File.Exists(Path.Combine(Dir("out"), "0001_t.tar.gz", "f.txt")))
 	End Sub
