@@ -1348,7 +1348,7 @@ exit_sub:
 
 			If pRetVal = eRetCode.failed Then
 				' メッセージ表示
-				If intPError = 1 Then
+				If Me.LstFile.Items.Count = 1 Then
 					strErrMsg = "エラーが発生しました." & vbCrLf & Trim(strErrMsg)
 					strErrMsg = strErrMsg & vbCrLf & strFileFullCurr
 					MsgBox(strErrMsg, MsgBoxStyle.Critical, "中止")

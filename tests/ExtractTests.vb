@@ -40,7 +40,8 @@ Public Class ExtractTests
 		Fire(f, "CmdStart_Click")
 
 		Assert.False(File.Exists(Path.Combine(Dir("out"), "s.txt")))
-		Assert.StartsWith(strZip & ": ", Log().Split({vbCrLf, vbLf}, StringSplitOptions.None).Last)
+		Assert.StartsWith("エラーが発生しました." & vbCrLf & strZip & ": ", Shown.Single)
+		Assert.Contains(vbLf & strZip & ": ", Log())
 		Assert.Equal({strZip}, f.LstZip.Items.Cast(Of String))
 	End Sub
 
@@ -126,5 +127,6 @@ Public Class ExtractTests
 		Fire(f, "CmdStart_Click")
 		Assert.Equal({"エラーがありました." & vbCrLf & "ログを確認してください."}, Shown)
 		Assert.Equal(6, f.LstZip.Items.Count)
+
 	End Sub
 End Class
