@@ -1409,11 +1409,13 @@ exit_sub:
 						' name. For example, i = 7 and "a.zip" give "0007_a.zip". With exactly one
 						' entry the copy goes straight into the output path. Overwrite is True, so
 						' same-named files from earlier archives are replaced. A copy exception
-						' becomes failed instead of stopping the loop.
+						' becomes failed, logged and listed, instead of stopping the loop.
 						My.Computer.FileSystem.CopyDirectory(strPathTemp, strPathPut, True)
 						etRet = eRetCode.ok
 					Catch ex As Exception
 						etRet = eRetCode.failed
+						rErrLog.Add(strFileFullCurr & ": " & ex.Message)
+						Me.LstZip.Items.Add(strFileFullCurr)
 					End Try
 					Me.lblMessageStatus.Text = " " & strStatusMsg
 					pDoevents()
@@ -1421,6 +1423,8 @@ exit_sub:
 			End If
 		Catch ex As Exception
 			'対象外のファイルありの場合スキップする
+			rErrLog.Add(strFileFullCurr & ": " & ex.Message)
+			Me.LstZip.Items.Add(strFileFullCurr)
 		End Try
 
 		Return etRet

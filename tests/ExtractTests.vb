@@ -128,5 +128,13 @@ Public Class ExtractTests
 		Assert.Equal({"エラーがありました." & vbCrLf & "ログを確認してください."}, Shown)
 		Assert.Equal(6, f.LstZip.Items.Count)
 
+		' A folder that the second archive holds where the first put a file: its copy fails.
+		File.Delete(Directory.GetFiles(Dir("out")).Single)
+		Dim strClash As String = Zip(Path.Combine(Dir("in"), "x2.zip"), "x/y.txt")
+		f.LstFile.Items.Clear()
+		f.LstFile.Items.AddRange({Zip(Path.Combine(Dir("in"), "x1.zip"), "x"), strClash})
+		Fire(f, "CmdStart_Click")
+		Assert.Contains(strClash & ": ", Log())
+		Assert.Equal({strClash}, f.LstZip.Items.Cast(Of String))
 	End Sub
 End Class
