@@ -51,6 +51,28 @@ Module basComm
 		End Try
 	End Sub
 
+	''' <summary>
+	''' The text protected for the current user (the system's data protection), as Base64, for a
+	''' settings file.
+	''' </summary>
+	Public Function pProtectString(ByVal strText As String) As String
+		Return Convert.ToBase64String(ProtectedData.Protect(Text.Encoding.UTF8.GetBytes(strText), Nothing,
+															DataProtectionScope.CurrentUser))
+	End Function
+
+	''' <summary>
+	''' The text that pProtectString gave; a text that it did not give, such as a password saved
+	''' in plain text before, is taken as it stands.
+	''' </summary>
+	Public Function pUnprotectString(ByVal strText As String) As String
+		Try
+			Return Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(strText), Nothing,
+																		DataProtectionScope.CurrentUser))
+		Catch ex As Exception
+			Return strText
+		End Try
+	End Function
+
 	Public Function pGetAppVersion(ByVal bolOption As Boolean) As String
 		Return My.Application.Info.Version.ToString
 	End Function

@@ -685,7 +685,7 @@ exit_sub:
 								Case "FILE_SERACH:"
 									Me.txtFileNmHeader.Text = strSW
 								Case "PASSWORD:"
-									Me.TxtPassword.Text = strSW
+									Me.TxtPassword.Text = pUnprotectString(strSW)
 								Case "UNZIP_RETRY:"
 									Me.ChkUnZip.Checked = bolSW
 								Case "CHK_COPYDEST:"
@@ -731,7 +731,7 @@ exit_sub:
 
 				sw.WriteLine("FOLDER_SERACH:" & Me.TxtPathPut.Text)
 				sw.WriteLine("FILE_SERACH:" & Me.txtFileNmHeader.Text)
-				sw.WriteLine("PASSWORD:" & Me.TxtPassword.Text)
+				sw.WriteLine("PASSWORD:" & pProtectString(Me.TxtPassword.Text))
 				sw.WriteLine("UNZIP_RETRY:" & Me.ChkUnZip.Checked.ToString)
 				sw.WriteLine("CHK_COPYDEST:" & Me.chkCopyDestination.Checked.ToString)
 				sw.WriteLine("CHK_UNZIPFOLDER1:" & Me.chkUnZipFolder1Top.Checked.ToString)
@@ -975,7 +975,7 @@ exit_sub:
 								Case "UNZIPUNZIP:"
 									Me.ChkUnZip.Checked = bolSW
 								Case "PASSWORD:"
-									Me.TxtPassword.Text = strSW
+									Me.TxtPassword.Text = pUnprotectString(strSW)
 								Case Else
 							End Select
 						End If
@@ -1011,7 +1011,7 @@ exit_sub:
 				sw.WriteLine("------------------------------------------------------")
 				sw.WriteLine("PUT_PATH:" & Me.TxtPathPut.Text)
 				sw.WriteLine("UNZIPUNZIP:" & Me.ChkUnZip.Checked.ToString)
-				sw.WriteLine("PASSWORD:" & Me.TxtPassword.Text)
+				sw.WriteLine("PASSWORD:" & pProtectString(Me.TxtPassword.Text))
 				sw.Close()
 
 			Catch ex As Exception

@@ -108,6 +108,7 @@ Public Class FolderTests
 
 		Assert.Equal({Dir("out"), "h", "pw"}, {f.TxtPathPut.Text, f.txtFileNmHeader.Text, f.TxtPassword.Text})
 		Assert.All({f.ChkUnZip, f.chkCopyDestination, f.chkUnZipFolder1Top, f.chkErrorSkip}, Sub(chk) Assert.True(chk.Checked))
+		Assert.DoesNotContain("PASSWORD:pw", File.ReadAllLines(Setting("setting_" & Dir("a").Replace("/", "／") & ".txt")))
 	End Sub
 
 	<Fact>

@@ -35,7 +35,7 @@ Public Class FormTests
 
 		Assert.Equal({"/x/a.zip"}, File.ReadAllLines(Setting("lordaVia.lst")))
 		Assert.Contains("PUT_PATH:" & Dir("out"), File.ReadAllLines(Setting("lordaVia.ini")))
-		Assert.Contains("PASSWORD:pw", File.ReadAllLines(Setting("lordaVia.ini")))
+		Assert.DoesNotContain("PASSWORD:pw", File.ReadAllLines(Setting("lordaVia.ini")))
 		Assert.Equal({Dir("in")}, File.ReadAllLines(Setting("ziptarfolder.lst")))
 		Assert.True(File.Exists(Setting("frmPluralUnZip.pos")))
 	End Sub
