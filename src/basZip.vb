@@ -120,6 +120,8 @@ Module basZip
             ' If the buffer is still blank, the library wrote nothing, so the message is empty.
             If VB.Trim(wszOutput) = "" Then
                 rMsg = ""
+            ElseIf VB.InStr(wszOutput, vbNullChar) = 0 Then
+                rMsg = VB.Trim(wszOutput)
             Else
 
                 ' Keeps the text before the first null character and drops the padding after it.
