@@ -640,7 +640,7 @@ exit_sub:
 			' default値設定
 			Me.chkCopyDestination.Checked = False
 			Me.chkUnZipFolder1Top.Checked = False
-			Me.chkUnZipFolder1Top.Checked = False
+			Me.chkErrorSkip.Checked = False
 
 			' ファイルがない場合
 			If Not IO.File.Exists(strFl) Then
@@ -722,11 +722,10 @@ exit_sub:
 				End If
 			End If
 
-			sw = New IO.StreamWriter(strFl)
-
 			Try
+				sw = New IO.StreamWriter(strFl)
 				sw.WriteLine("------------------------------------------------------")
-				sw.WriteLine("# File Make Date:" & Format(Now, "yyyy/MM/dd hh:mm:ss"))
+				sw.WriteLine("# File Make Date:" & Format(Now, "yyyy/MM/dd HH:mm:ss"))
 				sw.WriteLine("------------------------------------------------------")
 
 				sw.WriteLine("FOLDER_SERACH:" & Me.TxtPathPut.Text)
@@ -1007,7 +1006,7 @@ exit_sub:
 
 			Try
 				sw.WriteLine("------------------------------------------------------")
-				sw.WriteLine("# File Make Date:" & Format(Now, "yyyy/MM/dd hh:mm:ss"))
+				sw.WriteLine("# File Make Date:" & Format(Now, "yyyy/MM/dd HH:mm:ss"))
 				sw.WriteLine("------------------------------------------------------")
 				sw.WriteLine("PUT_PATH:" & Me.TxtPathPut.Text)
 				sw.WriteLine("UNZIPUNZIP:" & Me.ChkUnZip.Checked.ToString)
@@ -1568,7 +1567,7 @@ exit_sub:
 		Dim sw As IO.StreamWriter = New IO.StreamWriter(strPutLogPath)
 		Try
 			sw.WriteLine("------------------------------------------------------")
-			sw.WriteLine("# File Make Date:" & Format(Now, "yyyy/MM/dd hh:mm:ss"))
+			sw.WriteLine("# File Make Date:" & Format(Now, "yyyy/MM/dd HH:mm:ss"))
 			sw.WriteLine("000.zipzipに、圧縮ファイル解凍後に含まれているzipファイルを")
 			sw.WriteLine("解凍しました.")
 			sw.WriteLine("------------------------------------------------------")
