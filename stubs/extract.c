@@ -8,7 +8,7 @@
 #include "extract.h"
 
 /* Copies the path with "\" turned into "/", without surrounding quotes or spaces. */
-char *path_from(const char *text, size_t len)
+static char *path_from(const char *text, size_t len)
 {
 	while (len > 0 && (*text == ' ' || *text == '"')) { text++; len--; }
 	while (len > 0 && (text[len - 1] == ' ' || text[len - 1] == '"')) len--;

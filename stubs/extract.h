@@ -1,7 +1,6 @@
 /* Stand-in support for the Windows DLLs unzip32 and tar32: see extract.c. */
 #include <stddef.h>
 
-char *path_from(const char *text, size_t len);
 char *next_arg(const char **line);
 /* Extracts every entry of the archive, with its folders, into dest; raw also takes a plain
  * compressed file. 0 on success, else non-zero with libarchive's message in output. */
