@@ -1038,7 +1038,7 @@ exit_sub:
 		Dim intFileMoveReName As Integer = 0
 		Dim intFileMoveReNameErr As Integer = 0
 		Dim dtDateFrom As Date = Now
-		Dim intP As List(Of String) = New List(Of String)
+		Dim lstErrLog As List(Of String) = New List(Of String)
 		Dim intPError As Integer = 0
 		Dim bolStop As Boolean = False
 		Dim MR As MsgBoxResult = MsgBoxResult.No
@@ -1118,7 +1118,7 @@ exit_sub:
 			If strExtend = "ZIP" Or strExtend = "GZ" Then
 				' Only ZIP and GZ extensions are extracted. Any other file is counted as ok and
 				' skipped without an error.
-				pRetVal = UnZipTarFile(i, strFileFullCurr, strPathTemp, bolRecursion, intP)
+				pRetVal = UnZipTarFile(i, strFileFullCurr, strPathTemp, bolRecursion, lstErrLog)
 			Else
 				pRetVal = eRetCode.ok
 			End If
@@ -1144,7 +1144,7 @@ exit_sub:
 						MR = MsgBox(strMsgDisplay, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "確認")
 						If MR = MsgBoxResult.Yes Then
 							bolStop = True
-							intP.Add("エラーにより処理を中止")
+							lstErrLog.Add("エラーにより処理を中止")
 							Exit For
 						End If
 					End If
@@ -1159,7 +1159,7 @@ exit_sub:
 			If Me.mStop Then
 				strMsgDisplay = "中止しました."
 				MsgBox(Trim(strMsgDisplay), MsgBoxStyle.Critical, "中止")
-				intP.Add(strMsgDisplay)
+				lstErrLog.Add(strMsgDisplay)
 				Exit For
 			End If
 
@@ -1214,18 +1214,18 @@ exit_sub:
 		End If
 
 		'エラー
-		If intP.Count = 0 Then
+		If lstErrLog.Count = 0 Then
 		Else
 			'エラーをputlogファイルに出力する
 			Try
-				' The log is written into the output folder only when intP holds at least one
+				' The log is written into the output folder only when lstErrLog holds at least one
 				' error or stop message. Its name carries the time to the second.
 				strFileFullCurr = pAdd_PathFileNet(strPathPut, "★解凍_" & Format(Now, "yyyyMMddHHmmss") & ".log")
 				Dim sw As IO.StreamWriter = New IO.StreamWriter(strFileFullCurr)
 				sw.WriteLine("------------------------------------------------------")
 				sw.WriteLine("# File Make Date:" & Format(Now, "yyyy/MM/dd HH:mm:ss"))
 				sw.WriteLine("------------------------------------------------------")
-				sw.Write(String.Join(vbCrLf, intP))
+				sw.Write(String.Join(vbCrLf, lstErrLog))
 				sw.Close()
 
 			Catch ex As Exception
