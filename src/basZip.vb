@@ -105,7 +105,7 @@ Module basZip
     Public Function pZip32J(ByVal hwnd As IntPtr, ByVal strCmd As String, ByRef rMsg As String) As basComm.eRetCode
 
         Dim wszOutput As String = ""
-        Dim wIntPtr As Integer = 0
+        Dim wIntRet As Integer = 0
 
         ' The buffer is filled with 2048 spaces, and that length goes in as dwSize so the library
         ' knows how much it may write.
@@ -115,7 +115,7 @@ Module basZip
         ' instead of reaching the caller.
         Try
             'ファイル作成強制実行
-            wIntPtr = CInt(Zip(hwnd, strCmd, wszOutput, VB.Len(wszOutput)))
+            wIntRet = CInt(Zip(hwnd, strCmd, wszOutput, VB.Len(wszOutput)))
 
             ' If the buffer is still blank, the library wrote nothing, so the message is empty.
             If VB.Trim(wszOutput) = "" Then
@@ -133,12 +133,12 @@ Module basZip
             rMsg = "処理に失敗しました."
             rMsg += vbCrLf & " " & ex.Message
             rMsg += vbCrLf & "のエラーがありました."
-            wIntPtr = mINFAIL
+            wIntRet = mINFAIL
         End Try
 
 
         ' Zero is success. Any other value, including mINFAIL, is failure.
-        If wIntPtr <> 0 Then
+        If wIntRet <> 0 Then
             pZip32J = eRetCode.failed
         Else
             pZip32J = eRetCode.ok
@@ -156,12 +156,12 @@ Module basZip
     Public Function pUnZip32(ByVal hwnd As IntPtr, ByVal strCmd As String, ByRef rMsg As String) As basComm.eRetCode
 
         Dim wszOutput As String = ""
-        Dim wIntPtr As Integer = 0
+        Dim wIntRet As Integer = 0
 
         wszOutput = VB.LSet("", 2048)
         ' There is no Try here, unlike pZip32J, so an exception from the call reaches the caller
         ' and rMsg is left unchanged.
-        wIntPtr = CInt(UnZip(hwnd, strCmd, wszOutput, VB.Len(wszOutput)))
+        wIntRet = CInt(UnZip(hwnd, strCmd, wszOutput, VB.Len(wszOutput)))
 
         If wszOutput.Trim = "" Then
             rMsg = ""
@@ -171,7 +171,7 @@ Module basZip
             rMsg = VB.Left(wszOutput, VB.InStr(wszOutput, vbNullChar) - 1)
         End If
         ' A nonzero result counts as True and is reported as failed, the same rule as in pZip32J.
-        If wIntPtr Then
+        If wIntRet Then
             pUnZip32 = eRetCode.failed
         Else
             pUnZip32 = eRetCode.ok
