@@ -351,7 +351,7 @@ exit_sub:
 
 	Private Sub objMenuDelAll_Click(sender As Object, e As EventArgs) Handles objMenuDelAll.Click
 		Dim strMsg As String = "ファイルリストをクリアします."
-		Dim intRet As Integer = MsgBoxResult.Yes Or MsgBoxResult.No
+		Dim intRet As Integer = MsgBoxResult.No
 
 		intRet = MsgBox(strMsg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "確認")
 		If intRet = MsgBoxResult.Yes Then
