@@ -1189,9 +1189,8 @@ exit_sub:
 				' After a full pass that was not stopped, the output folder is searched for zip/gz
 				' files using the name-header filter. If the search succeeds, LstFile is backed up
 				' to lstFileBk and filled with the files found, and a second pass runs over them with
-				' bolRecursion True, which writes under
-				' "_Recursion". Only one extra level runs, because the nested call takes the
-				' restore branch and never searches again.
+				' bolRecursion True, which writes under "_Recursion". Only one extra level runs,
+				' because the nested call takes the restore branch and never searches again.
 				pRetVal = pGetPath2FileListNetA(strPathSerach, lstFolder, strFileNameHead,
 											0, True, strTypeUnZip, False, True, Nothing, Date.MinValue, "")
 				If pRetVal = eRetCode.failed Then
